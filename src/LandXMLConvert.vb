@@ -154,18 +154,6 @@ Public Class LandXMLConvert
                 End If
             End If
 
-            ' Process Info
-            InputFile = Path.GetFullPath(ArgArray(0))
-            ' ArgArray(1) is the .srv path. ArgArray(2) is taken as the .inp path only when a .srv
-            ' path was given.
-            If ArgArray(1).Trim <> "" Then
-                CAiCEOutputFile = Path.GetFullPath(ArgArray(1))
-                If ArgArray(2).Trim = "" Then
-                    ' NOP
-                Else
-                    GEOPAKOutputFile = Path.GetFullPath(ArgArray(2))
-                End If
-            End If
             Try
                 ' This normalises Z to four decimals. For example, "/Z12.3" becomes "12.3000" and
                 ' "/Z-5" becomes "-5.0000". With no Z option, Z stays "" and is passed on empty.
@@ -182,6 +170,18 @@ Public Class LandXMLConvert
                 Exit Sub
             End Try
             Try
+                ' Process Info
+                InputFile = Path.GetFullPath(ArgArray(0))
+                ' ArgArray(1) is the .srv path. ArgArray(2) is taken as the .inp path only when a .srv
+                ' path was given.
+                If ArgArray(1).Trim <> "" Then
+                    CAiCEOutputFile = Path.GetFullPath(ArgArray(1))
+                    If ArgArray(2).Trim = "" Then
+                        ' NOP
+                    Else
+                        GEOPAKOutputFile = Path.GetFullPath(ArgArray(2))
+                    End If
+                End If
                 ' Create other output filespecs
                 Dim FIn As FileInfo = New FileInfo(InputFile)
                 ' A missing input file is thrown here and reported by the handler below, not by

@@ -138,6 +138,8 @@ Public Class PointValue
         Try
             ' Splits at single spaces, so repeated spaces add empty fields that are counted too.
             _coors = Split(PointString)
+            ' An empty string splits into one empty field, which is no coordinate.
+            If PointString = "" Then Return 0
             Return Coors.Length
         Catch ex As Exception
             Return 0
@@ -165,9 +167,11 @@ Public Class PointValue
         Private _prefix As String = ""
         Private _lo As Integer = 0
         Private _hi As Integer
+        Private _name As String = ""
         Public Sub New()
         End Sub
         Public Sub New(ByVal p As String)
+            _name = p
             ' Lo must be read first: the call strips the number off p, which leaves only the
             ' prefix for the next assignment.
             Lo = SplitPrefixNum(p)
@@ -205,8 +209,8 @@ Public Class PointValue
             Return Prefix & Hi
         End Function
         ''' <summary>
-        ''' Gives "CP12-15" for a run and "CP12" for a single point. An empty prefix, as from an
-        ''' all-digit name, gives "".
+        ''' Gives "CP12-15" for a run and the point's own name for a single point. An empty
+        ''' prefix, as from an empty name, gives "".
         ''' </summary>
         Public ReadOnly Property Range() As String
             Get
@@ -215,7 +219,7 @@ Public Class PointValue
                     If Hi > Lo Then
                         Return Prefix & Lo.ToString & "-" & Hi.ToString
                     Else
-                        Return Prefix & Lo.ToString
+                        Return _name
                     End If
                 End If
 

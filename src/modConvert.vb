@@ -285,20 +285,22 @@ Module ModConvert
                     Dim XMLPlanFeatures As New LandXMLNamespace.LandXMLPlanFeatures
                     XMLPlanFeatures.name = XMLplan.name
                     XMLPlanFeatures = XMLtmp.AddFeatures(XMLPlanFeatures)
+                    Dim collectionList As New SortedList
 
                     For Each XMLFeatCode As LandXMLNamespace.LandXMLPlanFeaturesPlanFeature In XMLplan.PlanFeature
                         codeName = XMLplan.name + "?" + XMLFeatCode.name
                         ' The duplicate check uses the upper-cased name across every PlanFeatures
-                        ' collection seen so far. A repeated name is logged and left out, and
-                        ' features are then added in sorted name order.
+                        ' collection seen so far. A repeated name is logged and left out, and this
+                        ' collection's features are then added in sorted name order.
                         If Not featureList.Contains(XMLFeatCode.name.ToUpper) Then
                             featureList.Add(XMLFeatCode.name.ToUpper, XMLFeatCode)
+                            collectionList.Add(XMLFeatCode.name.ToUpper, XMLFeatCode)
                         Else
                             wlog.WriteLine(" ERROR: Failed to include Plan Feature. Reason: Duplicate Plan Features not allowed.")
                         End If
                     Next
 
-                    For Each myde As DictionaryEntry In featureList
+                    For Each myde As DictionaryEntry In collectionList
                         codearr = Split(myde.Key, "?")
                         XMLPlanFeatures.AddFeature(myde.Value)
                     Next
