@@ -30,7 +30,8 @@ Namespace Global.LandXMLNamespace
         Public Sub Write(ByVal path As String)
             If path Is Nothing OrElse path.Trim = "" Then Return
             Dim serializer As New XmlSerializer(GetType(LandXML))
-            Using writer As New StreamWriter(path, False)
+            ' XmlWriter, unlike the serializer's own text writer, keeps tabs in attributes as &#x9;.
+            Using writer As XmlWriter = XmlWriter.Create(path, New XmlWriterSettings With {.Indent = True})
                 serializer.Serialize(writer, Me)
             End Using
         End Sub

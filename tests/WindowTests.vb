@@ -143,6 +143,7 @@ Public Class WindowTests
         Assert.Equal({"EP", "NO CODES"}, Names(document, "CgPoints"))
         Assert.Equal("Points Grouped by Point Codes", CType(document.GetElementsByTagName("CgPoints")(0), XmlElement).GetAttribute("desc"))
         Assert.Equal({"CP1", "CP2", "CP3", "X9"}, Names(document, "CgPoint"))
+        Assert.Equal("curb" & vbTab & "north side", CType(document.GetElementsByTagName("CgPoint")(0), XmlElement).GetAttribute("desc"))
         Assert.Equal({"EDGE", "SHLD"}, Names(document, "PlanFeature"))
         Assert.Equal({"Route 9"}, Names(document, "Project"))
         Assert.Equal(1, document.GetElementsByTagName("Metric").Count)
