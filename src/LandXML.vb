@@ -19,8 +19,8 @@ Namespace Global.LandXMLNamespace
         <XmlAnyAttribute()> Public AnyAttr() As XmlAttribute
 
         Public Shared Function Read(ByVal path As String) As LandXML
-            Using reader As New StreamReader(path)
-                Return CType(New XmlSerializer(GetType(LandXML)).Deserialize(reader), LandXML)
+            Using stream As New FileStream(path, FileMode.Open, FileAccess.Read)
+                Return CType(New XmlSerializer(GetType(LandXML)).Deserialize(stream), LandXML)
             End Using
         End Function
 

@@ -148,11 +148,21 @@ Public Class WindowTests
         Assert.Equal({"Route 9"}, Names(document, "Project"))
         Assert.Equal(1, document.GetElementsByTagName("Metric").Count)
 
+        Assert.Equal({"Storm"}, Names(document, "PipeNetworks"))
+
         form.CheckBoxXMLPoints.Checked = False
         form.ButtonProcess.PerformClick()
         Assert.Empty(Names(Grouped(), "CgPoints"))
         Assert.Equal({"EDGE", "SHLD"}, Names(Grouped(), "PlanFeature"))
         Assert.Equal(16, File.ReadAllLines(InFolder("survey.srv")).Length)
+
+        form.CheckBoxXMLPoints.Checked = True
+        form.CheckBoxXMLChains.Checked = False
+        form.ButtonProcess.PerformClick()
+        Assert.Equal({"EP", "NO CODES"}, Names(Grouped(), "CgPoints"))
+        Assert.Empty(Names(Grouped(), "PlanFeature"))
+        Assert.Empty(Names(Grouped(), "PipeNetworks"))
+        Assert.Contains("CN: SHLD", File.ReadAllLines(InFolder("survey.kcp")))
     End Sub
 
     <Fact>
