@@ -18,9 +18,14 @@ Namespace Global.LandXMLNamespace
         <XmlAnyElement("PipeNetworks", Namespace:=LandXML.XmlNamespace)> Public PipeNetworks() As XmlElement
         <XmlAnyAttribute()> Public AnyAttr() As XmlAttribute
 
+        ''' <summary>
+        ''' Made once, since building a serializer is slow and Convert both reads and writes.
+        ''' </summary>
+        Private Shared ReadOnly Serializer As New XmlSerializer(GetType(LandXML))
+
         Public Shared Function Read(ByVal path As String) As LandXML
             Using stream As New FileStream(path, FileMode.Open, FileAccess.Read)
-                Return CType(New XmlSerializer(GetType(LandXML)).Deserialize(stream), LandXML)
+                Return CType(Serializer.Deserialize(stream), LandXML)
             End Using
         End Function
 
@@ -29,10 +34,9 @@ Namespace Global.LandXMLNamespace
         ''' </summary>
         Public Sub Write(ByVal path As String)
             If path Is Nothing OrElse path.Trim = "" Then Return
-            Dim serializer As New XmlSerializer(GetType(LandXML))
             ' XmlWriter, unlike the serializer's own text writer, keeps tabs in attributes as &#x9;.
             Using writer As XmlWriter = XmlWriter.Create(path, New XmlWriterSettings With {.Indent = True})
-                serializer.Serialize(writer, Me)
+                Serializer.Serialize(writer, Me)
             End Using
         End Sub
 

@@ -34,9 +34,9 @@ Public Class WindowTests
         Return Path.Combine(folder, name)
     End Function
 
-    Private Function Grouped() As XmlDocument
+    Private Function Grouped(Optional ByVal input As String = "survey") As XmlDocument
         Dim document As New XmlDocument
-        document.Load(InFolder("survey_Grouped.xml"))
+        document.Load(InFolder(input & "_Grouped.xml"))
         Return document
     End Function
 
@@ -152,16 +152,18 @@ Public Class WindowTests
 
         form.CheckBoxXMLPoints.Checked = False
         form.ButtonProcess.PerformClick()
-        Assert.Empty(Names(Grouped(), "CgPoints"))
-        Assert.Equal({"EDGE", "SHLD"}, Names(Grouped(), "PlanFeature"))
+        document = Grouped()
+        Assert.Empty(Names(document, "CgPoints"))
+        Assert.Equal({"EDGE", "SHLD"}, Names(document, "PlanFeature"))
         Assert.Equal(16, File.ReadAllLines(InFolder("survey.srv")).Length)
 
         form.CheckBoxXMLPoints.Checked = True
         form.CheckBoxXMLChains.Checked = False
         form.ButtonProcess.PerformClick()
-        Assert.Equal({"EP", "NO CODES"}, Names(Grouped(), "CgPoints"))
-        Assert.Empty(Names(Grouped(), "PlanFeature"))
-        Assert.Empty(Names(Grouped(), "PipeNetworks"))
+        document = Grouped()
+        Assert.Equal({"EP", "NO CODES"}, Names(document, "CgPoints"))
+        Assert.Empty(Names(document, "PlanFeature"))
+        Assert.Empty(Names(document, "PipeNetworks"))
         Assert.Contains("CN: SHLD", File.ReadAllLines(InFolder("survey.kcp")))
     End Sub
 
@@ -176,8 +178,7 @@ Public Class WindowTests
         form.CheckBoxOrderBy.Checked = True
         form.ComboBoxGroupBy.SelectedItem = GroupBy.Zone
         form.ButtonProcess.PerformClick()
-        Dim document As New XmlDocument
-        document.Load(InFolder("zones_Grouped.xml"))
+        Dim document As XmlDocument = Grouped("zones")
         Assert.Equal({"1", "2"}, Names(document, "CgPoints"))
         Assert.Equal({"P2", "P1"}, Names(document, "CgPoint"))
         Assert.Equal({"F1", "F2", "F3"}, Names(document, "PlanFeature"))
