@@ -190,8 +190,10 @@ Public Class LandXMLConvert
                     If CAiCEOutputFile Is Nothing Then
                         CAiCEOutputFile = Path.Combine(Path.GetDirectoryName(InputFile), Path.GetFileNameWithoutExtension(InputFile) & ".srv")
                     End If
-                    ' CAiCEOutputKCP is never set from the arguments, so the .kcp file is always
-                    ' placed beside the input file.
+                    ' Without a fourth path, the .kcp file is placed beside the input file.
+                    If ArgArray(3).Trim <> "" Then
+                        CAiCEOutputKCP = Path.GetFullPath(ArgArray(3))
+                    End If
                     If CAiCEOutputKCP Is Nothing Then
                         CAiCEOutputKCP = Path.Combine(Path.GetDirectoryName(InputFile), Path.GetFileNameWithoutExtension(InputFile) & ".kcp")
                     End If

@@ -59,6 +59,11 @@ Public Class CommandLineTests
         Assert.True(File.Exists(Path.Combine(folder, "out", "y.inp")))
         Assert.True(File.Exists(Path.Combine(folder, "out", "survey_log.txt")))
         Assert.True(File.Exists(Path.Combine(folder, "survey.kcp")))
+
+        File.Delete(Path.Combine(folder, "survey.kcp"))
+        RunProgram(folder, "survey.xml", "out/x.srv", "out/y.inp", "/Z5", "out/z.kcp")
+        Assert.Contains("PN: CP2" & vbLf & "XC: 2010.0" & vbLf & "YC: 5010.0" & vbLf, File.ReadAllText(Path.Combine(folder, "out", "z.kcp")))
+        Assert.False(File.Exists(Path.Combine(folder, "survey.kcp")))
     End Sub
 
     <Fact>
