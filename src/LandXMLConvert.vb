@@ -97,7 +97,7 @@ Public Class LandXMLConvert
             Dim argIdx As Integer = 0
             If CmdArgs.Length > 0 Then
                 ' GET Input Data File Spec
-                If CmdArgs(0).ToLower.Substring(0, 2) <> "-z" And CmdArgs(0).ToLower.Substring(0, 2) <> "/z" Then
+                If Left(CmdArgs(0).ToLower, 2) <> "-z" And Left(CmdArgs(0).ToLower, 2) <> "/z" Then
                     ArgArray(0) = CmdArgs(0)
                     argIdx += 1
                 ElseIf CmdArgs(0).Length > 2 Then
@@ -108,7 +108,7 @@ Public Class LandXMLConvert
             End If
             ' SRVfilespec
             If CmdArgs.Length > 1 Then
-                If CmdArgs(1).ToLower.Substring(0, 2) <> "-z" And CmdArgs(1).ToLower.Substring(0, 2) <> "/z" Then
+                If Left(CmdArgs(1).ToLower, 2) <> "-z" And Left(CmdArgs(1).ToLower, 2) <> "/z" Then
                     ArgArray(argIdx) = CmdArgs(1)
                     argIdx += 1
                 ElseIf CmdArgs(1).Length > 2 Then
@@ -119,7 +119,7 @@ Public Class LandXMLConvert
             End If
             ' GEOPAKFileSpec
             If CmdArgs.Length > 2 Then
-                If CmdArgs(2).ToLower.Substring(0, 2) <> "-z" And CmdArgs(2).ToLower.Substring(0, 2) <> "/z" Then
+                If Left(CmdArgs(2).ToLower, 2) <> "-z" And Left(CmdArgs(2).ToLower, 2) <> "/z" Then
                     ArgArray(argIdx) = CmdArgs(2)
                     argIdx += 1
                 ElseIf CmdArgs(2).Length > 2 Then
@@ -132,7 +132,7 @@ Public Class LandXMLConvert
 
             ' KCPFileSpec
             If CmdArgs.Length > 3 Then
-                If CmdArgs(3).ToLower.Substring(0, 2) <> "-z" And CmdArgs(3).ToLower.Substring(0, 2) <> "/z" Then
+                If Left(CmdArgs(3).ToLower, 2) <> "-z" And Left(CmdArgs(3).ToLower, 2) <> "/z" Then
                     ArgArray(argIdx) = CmdArgs(3)
                     argIdx += 1
                 ElseIf CmdArgs(3).Length > 2 Then
@@ -144,7 +144,7 @@ Public Class LandXMLConvert
 
             ' Default Z spec, "Missing Z value"
             If CmdArgs.Length > 4 Then
-                If CmdArgs(4).ToLower.Substring(0, 2) <> "-z" And CmdArgs(4).ToLower.Substring(0, 2) <> "/z" Then
+                If Left(CmdArgs(4).ToLower, 2) <> "-z" And Left(CmdArgs(4).ToLower, 2) <> "/z" Then
                     ArgArray(argIdx) = CmdArgs(4)
                     argIdx += 1
                 ElseIf CmdArgs(4).Length > 2 Then
@@ -157,11 +157,11 @@ Public Class LandXMLConvert
             Try
                 ' This normalises Z to four decimals. For example, "/Z12.3" becomes "12.3000" and
                 ' "/Z-5" becomes "-5.0000". With no Z option, Z stays "" and is passed on empty.
-                ' CDbl parses with the current culture.
+                ' Z is read and written with a decimal dot, whatever the culture.
                 Z = Trim(Z)
                 If Z <> "" Then
-                    Dim dblZ As Double = CDbl(Z)
-                    Z = dblZ.ToString("F4")
+                    Dim dblZ As Double = Double.Parse(Z, Globalization.CultureInfo.InvariantCulture)
+                    Z = dblZ.ToString("F4", Globalization.CultureInfo.InvariantCulture)
                 End If
             Catch ex As Exception
                 ' This is written to the console even when none is attached, so a forms-started
@@ -214,7 +214,11 @@ Public Class LandXMLConvert
                         Try
                             FOut.Delete()
                         Catch ex As Exception
-                            Console.WriteLine("Error overwriting output file. " & ex.Message)
+                            If AttachedToConsole Then
+                                Console.WriteLine("Error overwriting output file. " & ex.Message)
+                            Else
+                                MessageBox.Show("Error overwriting output file. " & ex.Message, My.Application.Info.Title & " - Processing Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            End If
                             Exit Sub
                         End Try
                     End If
@@ -223,7 +227,11 @@ Public Class LandXMLConvert
                         Try
                             FOut.Delete()
                         Catch ex As Exception
-                            Console.WriteLine("Error overwriting output file. " & ex.Message)
+                            If AttachedToConsole Then
+                                Console.WriteLine("Error overwriting output file. " & ex.Message)
+                            Else
+                                MessageBox.Show("Error overwriting output file. " & ex.Message, My.Application.Info.Title & " - Processing Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            End If
                             Exit Sub
                         End Try
                     End If

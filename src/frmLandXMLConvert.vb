@@ -339,10 +339,12 @@ Public Class frmLandXMLConvert
                 INPOutputPath = ""
                 XMLOutputPath = ""
 
+                ' An empty box is skipped here and gets its default path below.
                 ' Each existing output is deleted before conversion. If a later block fails and
                 ' exits, files deleted by the earlier blocks stay deleted. The Finally below still
                 ' restores the form, because these exits are inside the outer Try.
                 Try
+                    If TextBoxOutSRV.Text.Trim = "" Then Exit Try
                     SRVOutputPath = System.IO.Path.GetFullPath(TextBoxOutSRV.Text)
                     ' If file exists delete
                     Dim fiout As New FileInfo(SRVOutputPath)
@@ -357,6 +359,7 @@ Public Class frmLandXMLConvert
                     Exit Sub
                 End Try
                 Try
+                    If TextBoxOutKCP.Text.Trim = "" Then Exit Try
                     KCPOutputPath = System.IO.Path.GetFullPath(TextBoxOutKCP.Text)
                     ' If file exists delete
                     Dim fiout As New FileInfo(KCPOutputPath)
@@ -371,6 +374,7 @@ Public Class frmLandXMLConvert
                     Exit Sub
                 End Try
                 Try
+                    If TextBoxOutINP.Text.Trim = "" Then Exit Try
                     INPOutputPath = System.IO.Path.GetFullPath(TextBoxOutINP.Text)
                     ' If file exists delete
                     Dim fiout As New FileInfo(INPOutputPath)
@@ -385,6 +389,7 @@ Public Class frmLandXMLConvert
                     Exit Sub
                 End Try
                 Try
+                    If TextBoxOutXML.Text.Trim = "" Then Exit Try
                     XMLOutputPath = System.IO.Path.GetFullPath(TextBoxOutXML.Text)
                     ' If file exists delete
                     Dim fiout As New FileInfo(XMLOutputPath)
@@ -658,7 +663,7 @@ Public Class frmLandXMLConvert
             Case ".", "-", "-."
                 TextBoxDefaultZ.Text = "0.0000"
             Case Else
-                TextBoxDefaultZ.Text = Val(TextBoxDefaultZ.Text).ToString("F4")
+                TextBoxDefaultZ.Text = Val(TextBoxDefaultZ.Text).ToString("F4", Globalization.CultureInfo.InvariantCulture)
         End Select
 
     End Sub

@@ -174,14 +174,14 @@ Module ModConvert
     ''' <summary>
     ''' Returns a copy of lxml with CgPoints regrouped into one collection per distinct code, name,
     ''' role or zone, and plan features re-added under their collections in name order. Any
-    ''' exception is swallowed and the ungrouped input is returned with nothing logged.
+    ''' exception is logged and an ungrouped copy of the input is returned.
     ''' </summary>
     Private Function XMLGroupBy(ByVal lxml As LandXMLNamespace.LandXML, ByVal gb As GroupBy, ByVal wlog As System.IO.StreamWriter) As LandXMLNamespace.LandXML
 
         Try
-            ' With no grouping the same object is returned, not a copy, so any change the caller
-            ' makes to the result also reaches lxml.
-            If (gb = GroupBy.None) Then Return lxml
+            ' With no grouping a copy is still returned, so the caller can drop its points or
+            ' features without changing lxml.
+            If (gb = GroupBy.None) Then Return lxml.Clone
             Dim XMLtmp As New LandXMLNamespace.LandXML
             XMLtmp = lxml.Clone
             ' Cleared on the copy so the regrouped points and features below replace the originals
@@ -313,9 +313,10 @@ Module ModConvert
             Return XMLtmp
 
         Catch ex As Exception
+            wlog.WriteLine(" FAILED: Could not group LandXML data. Reason: " + ex.Message)
         End Try
 
-        Return lxml
+        Return lxml.Clone
 
     End Function
 
@@ -793,6 +794,7 @@ Module ModConvert
                                                         ' A single undefined point drops the whole feature.
                                                         ' Nothing has been written for it yet, so the jump
                                                         ' leaves no partial command in the file.
+                                                        errOccurred = True
                                                         GoTo NextFeatureCode
                                                     End If
                                                     errOccurred = True

@@ -70,6 +70,7 @@ Public Class CommandLineTests
     Public Sub MissingInputIsReported()
         Dim output As String = RunProgram(NewWorkFolder(), "nothere.xml")
         Assert.Contains("Error converting data. Reason: Missing input file", output)
+        Assert.Contains("Error converting data. Reason: Missing input file", RunProgram(NewWorkFolder(), "a"))
     End Sub
 
     <Fact>

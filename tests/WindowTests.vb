@@ -96,9 +96,16 @@ Public Class WindowTests
         Assert.True(key.Handled)
         Assert.Equal("Too many decimal(.) characters.", form.ToolStripStatusLabel1.Text)
 
-        form.TextBoxDefaultZ.Text = "-5.5"
-        Raise(form.TextBoxDefaultZ, "OnValidating", New CancelEventArgs)
-        Assert.Equal("-5.5000", form.TextBoxDefaultZ.Text)
+        ' A culture with a decimal comma still gives the dot that the SRV file takes.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            form.TextBoxDefaultZ.Text = "-5.5"
+            Raise(form.TextBoxDefaultZ, "OnValidating", New CancelEventArgs)
+            Assert.Equal("-5.5000", form.TextBoxDefaultZ.Text)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Assert.Equal("Ready", form.ToolStripStatusLabel1.Text)
         form.TextBoxDefaultZ.Text = "1.23456"
         Dim validating As New CancelEventArgs
@@ -165,6 +172,18 @@ Public Class WindowTests
         Assert.Empty(Names(document, "PlanFeature"))
         Assert.Empty(Names(document, "PipeNetworks"))
         Assert.Contains("CN: SHLD", File.ReadAllLines(InFolder("survey.kcp")))
+
+        ' A feature without a name stops the grouping; unchecking XML Points must still leave the
+        ' points in the SRV file.
+        File.WriteAllText(InFolder("nameless.xml"), "<LandXML xmlns=""http://www.landxml.org/schema/LandXML-1.2""><CgPoints>" &
+                          "<CgPoint name=""A1"" pointGeometry=""irregular"" DTMAttribute=""random"">1 2 3</CgPoint></CgPoints>" &
+                          "<PlanFeatures><PlanFeature/></PlanFeatures></LandXML>")
+        form.TextBoxInput.Text = InFolder("nameless.xml")
+        form.ButtonSetSRV.PerformClick()
+        form.CheckBoxXMLPoints.Checked = False
+        form.CheckBoxXMLChains.Checked = True
+        form.ButtonProcess.PerformClick()
+        Assert.Contains("I R  2 1 3 -1 A1 ", File.ReadAllLines(InFolder("nameless.srv")))
     End Sub
 
     <Fact>
