@@ -8,18 +8,18 @@ Module ModConvert
     Dim lxml As New LandXMLNamespace.LandXML
 
     ''' <summary>
-    ''' cmdargs must hold at least six entries: input LandXML, SRV, INP, grouped XML, log, and the
-    ''' text passed to Convert2CAiCE as z. Each stage has its own Try, so a failed stage is logged
-    ''' and the next stage still runs.
+    ''' cmdargs must hold at least six entries: input LandXML, SRV, KCP, INP, log, and the default
+    ''' Z passed to Convert2CAiCE as z. Each stage has its own Try, so a failed stage is logged and
+    ''' the next stage still runs.
     ''' </summary>
     Sub Convert(ByVal cmdargs() As String, ByVal Group As GroupBy)
         ' Each element of args variable contains each part of command line arguments
         Dim fileinXML As String = cmdargs(0)
         Dim fileoutSRV As String = cmdargs(1)
-        Dim fileoutINP As String = cmdargs(2)
-        Dim fileoutXML As String = cmdargs(3)
+        Dim fileoutKCP As String = cmdargs(2)
+        Dim fileoutINP As String = cmdargs(3)
         Dim filelog As String = cmdargs(4)
-        Dim filepddesc As String = cmdargs(5)
+        Dim defaultZ As String = cmdargs(5)
         Dim errOccurred As Boolean = False
 
         Dim Version As String
@@ -112,7 +112,7 @@ Module ModConvert
 
                     ' Only errors come back as True. Warnings are logged but do not change the
                     ' final status.
-                    Dim logerr As Boolean = Convert2CAiCE(fileoutSRV, fileoutINP, wlog, filepddesc)
+                    Dim logerr As Boolean = Convert2CAiCE(fileoutSRV, fileoutKCP, wlog, defaultZ)
                     If (logerr) Then errOccurred = True
 
                 Catch ex As Exception
@@ -135,7 +135,7 @@ Module ModConvert
                     End If
 
                     If writepointsINP Or writechainsINP Then
-                        Dim logerr As Boolean = Convert2GEOPAK(fileoutXML, wlog)
+                        Dim logerr As Boolean = Convert2GEOPAK(fileoutINP, wlog)
                         If (logerr) Then errOccurred = True
                     End If
 
