@@ -23,7 +23,6 @@ Public Class LandXMLConvert
 
         If CmdArgs.Length > 0 Then
             ' Overhead for running in a console
-            Dim ThisProcess As Process = Process.GetCurrentProcess
             ' AttachConsole(-1) attaches to the console of the parent process. Without it this
             ' windowed program has nowhere for Console output to go. It returns False when there
             ' is no parent console, such as a start from Explorer, and message boxes are used

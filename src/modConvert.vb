@@ -182,8 +182,7 @@ Module ModConvert
             ' With no grouping a copy is still returned, so the caller can drop its points or
             ' features without changing lxml.
             If (gb = GroupBy.None) Then Return lxml.Clone
-            Dim XMLtmp As New LandXMLNamespace.LandXML
-            XMLtmp = lxml.Clone
+            Dim XMLtmp As LandXMLNamespace.LandXML = lxml.Clone
             ' Cleared on the copy so the regrouped points and features below replace the originals
             ' instead of adding to them.
             XMLtmp.CgPoints = Nothing
