@@ -52,7 +52,7 @@ Partial Class frmLandXMLConvert
         Me.InputPanel = New System.Windows.Forms.Panel()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.CheckBoxSVRPoints = New System.Windows.Forms.CheckBox()
+        Me.CheckBoxSRVPoints = New System.Windows.Forms.CheckBox()
         Me.CheckBoxKCPChains = New System.Windows.Forms.CheckBox()
         Me.CheckBoxSRVChains = New System.Windows.Forms.CheckBox()
         Me.CheckBoxKCPPoints = New System.Windows.Forms.CheckBox()
@@ -372,7 +372,7 @@ Partial Class frmLandXMLConvert
         '
         Me.GroupBox1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.GroupBox1.Controls.Add(Me.Label2)
-        Me.GroupBox1.Controls.Add(Me.CheckBoxSVRPoints)
+        Me.GroupBox1.Controls.Add(Me.CheckBoxSRVPoints)
         Me.GroupBox1.Controls.Add(Me.CheckBoxKCPChains)
         Me.GroupBox1.Controls.Add(Me.CheckBoxSRVChains)
         Me.GroupBox1.Controls.Add(Me.CheckBoxKCPPoints)
@@ -396,16 +396,16 @@ Partial Class frmLandXMLConvert
         Me.Label2.TabIndex = 28
         Me.Label2.Text = "Output"
         '
-        'CheckBoxSVRPoints
+        'CheckBoxSRVPoints
         '
-        Me.CheckBoxSVRPoints.AutoSize = True
-        Me.CheckBoxSVRPoints.Checked = True
-        Me.CheckBoxSVRPoints.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.CheckBoxSVRPoints.Location = New System.Drawing.Point(18, 42)
-        Me.CheckBoxSVRPoints.Name = "CheckBoxSVRPoints"
-        Me.CheckBoxSVRPoints.Size = New System.Drawing.Size(15, 14)
-        Me.CheckBoxSVRPoints.TabIndex = 11
-        Me.CheckBoxSVRPoints.UseVisualStyleBackColor = True
+        Me.CheckBoxSRVPoints.AutoSize = True
+        Me.CheckBoxSRVPoints.Checked = True
+        Me.CheckBoxSRVPoints.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.CheckBoxSRVPoints.Location = New System.Drawing.Point(18, 42)
+        Me.CheckBoxSRVPoints.Name = "CheckBoxSRVPoints"
+        Me.CheckBoxSRVPoints.Size = New System.Drawing.Size(15, 14)
+        Me.CheckBoxSRVPoints.TabIndex = 11
+        Me.CheckBoxSRVPoints.UseVisualStyleBackColor = True
         '
         'CheckBoxKCPChains
         '
@@ -747,7 +747,7 @@ Partial Class frmLandXMLConvert
     Friend WithEvents CheckBoxINPChains As System.Windows.Forms.CheckBox
     Friend WithEvents CheckBoxINPPoints As System.Windows.Forms.CheckBox
     Friend WithEvents CheckBoxSRVChains As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckBoxSVRPoints As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxSRVPoints As System.Windows.Forms.CheckBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents Label2 As System.Windows.Forms.Label

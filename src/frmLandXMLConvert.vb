@@ -22,7 +22,7 @@ Public Class frmLandXMLConvert
     ''' </summary>
     Dim InputExists As Boolean = False
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmLandXMLConvert_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The resource name is the root namespace plus the file name. Renaming either breaks this
         ' lookup.
         WebBrowserAbout.DocumentStream = Assembly.GetAssembly(Me.GetType).GetManifestResourceStream("LandXMLConvert.HTMLPageHelp.htm")
@@ -40,7 +40,7 @@ Public Class frmLandXMLConvert
         CheckBoxKCPChains.Enabled = False
         CheckBoxKCPPoints.Enabled = False
         CheckBoxSRVChains.Enabled = False
-        CheckBoxSVRPoints.Enabled = False
+        CheckBoxSRVPoints.Enabled = False
         CheckBoxXMLChains.Enabled = False
         CheckBoxXMLPoints.Enabled = False
         ButtonProcess.Enabled = False
@@ -84,7 +84,7 @@ Public Class frmLandXMLConvert
         End With
     End Sub
 
-    Private Sub ButtonOutputFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOutputFileSRV.Click
+    Private Sub ButtonOutputFileSRV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOutputFileSRV.Click
         With SaveFileDialog1
             .FileName = TextBoxOutSRV.Text
             If .ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -211,7 +211,7 @@ Public Class frmLandXMLConvert
         CheckBoxKCPChains.Enabled = False
         CheckBoxKCPPoints.Enabled = False
         CheckBoxSRVChains.Enabled = False
-        CheckBoxSVRPoints.Enabled = False
+        CheckBoxSRVPoints.Enabled = False
         CheckBoxXMLChains.Enabled = False
         CheckBoxXMLPoints.Enabled = False
         ButtonProcess.Enabled = False
@@ -237,7 +237,7 @@ Public Class frmLandXMLConvert
                 CheckBoxKCPChains.Enabled = True
                 CheckBoxKCPPoints.Enabled = True
                 CheckBoxSRVChains.Enabled = True
-                CheckBoxSVRPoints.Enabled = True
+                CheckBoxSRVPoints.Enabled = True
                 ButtonProcess.Enabled = True
                 CheckBoxDefaultZ.Enabled = True
                 ' These two follow their checkboxes, so an unchecked option keeps its field
@@ -668,7 +668,7 @@ Public Class frmLandXMLConvert
 
     End Sub
 
-    Private Sub CheckBoxSortBy_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxOrderBy.CheckedChanged
+    Private Sub CheckBoxOrderBy_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxOrderBy.CheckedChanged
         ' The group choice is enabled only when ordering is on and the input file exists.
         ComboBoxGroupBy.Enabled = CheckBoxOrderBy.Checked And InputExists
     End Sub

@@ -332,7 +332,7 @@ Module ModConvert
         Dim warnOccurred As Boolean = False
 
         If (WindowsFormEnabled) Then
-            pointArray(0) = frmMain.CheckBoxSVRPoints.Checked
+            pointArray(0) = frmMain.CheckBoxSRVPoints.Checked
             pointArray(1) = frmMain.CheckBoxSRVChains.Checked
             pointArray(2) = frmMain.CheckBoxKCPPoints.Checked
             pointArray(3) = frmMain.CheckBoxKCPChains.Checked
