@@ -553,7 +553,7 @@ Public Class frmLandXMLConvert
         ' Checking fills in "-99999.9900". Unchecking clears the text, so Convert then receives an
         ' empty default Z. The box is enabled only while the input file exists.
         If CheckBoxDefaultZ.Checked = True Then
-            TextBoxDefaultZ.Text = "-99999.9900"
+            TextBoxDefaultZ.Text = Default_Z
             If InputExists Then TextBoxDefaultZ.Enabled = True
         Else
             TextBoxDefaultZ.Text = ""
@@ -661,7 +661,7 @@ Public Class frmLandXMLConvert
         ' are mapped to zero explicitly.
         Select Case TextBoxDefaultZ.Text.Trim
             Case ".", "-", "-."
-                TextBoxDefaultZ.Text = "0.0000"
+                TextBoxDefaultZ.Text = Default_Zero
             Case Else
                 TextBoxDefaultZ.Text = Val(TextBoxDefaultZ.Text).ToString("F4", Globalization.CultureInfo.InvariantCulture)
         End Select
